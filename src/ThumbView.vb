@@ -350,6 +350,7 @@ End Function
      Dim D As Date = CType(dyThumb.Fields("Date").Value, Date)
      Dim S As Long = CType(dyThumb.Fields("Size").Value, Long)
      If D <> CType(Rt.SubItems(3).Text, Date) Or S <> CType(Rt.SubItems(2).Text, Integer) Then
+      dyThumb.Delete()
       SaveThumbnailToDB(dyThumb, Rt)
       Me.RedrawItems(Rt.Index, Rt.Index, False)
      Else
@@ -392,8 +393,7 @@ End Function
     NW = W
     NH = H
    End If
-   ' Thumbnails are stored at 16-bit RGB555.
-   Dim BMP As New Bitmap(NW, NH, System.Drawing.Imaging.PixelFormat.Format16bppRgb555)
+   Dim BMP As New Bitmap(NW, NH, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
    Dim GR As Graphics = Graphics.FromImage(BMP)
    GR.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
    GR.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.None
@@ -443,7 +443,7 @@ Public Sub SaveThumbnailToDB(ByRef tRec As Recordset, ByVal Itm As ListViewItem)
   Err.Clear()
   ' Unreadable files get a 1x1 placeholder that is cached as well, so they are not rescaled while
   ' their date and size stay the same.
-  thum = New Bitmap(1, 1, System.Drawing.Imaging.PixelFormat.Format16bppRgb555)
+  thum = New Bitmap(1, 1, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
  End If
  Itm.Tag = thum
  thum.Save(MS, Imaging.ImageFormat.Jpeg)

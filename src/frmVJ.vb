@@ -8,7 +8,10 @@ Partial Public Class frmVJ
     Dim NoRotate As Boolean
     Dim Pat As String
     Dim Path3D As String
-    Dim IniFile As String
+    ''' <summary>
+    ''' Set once the destination folder's thumbnails have been loaded on start.
+    ''' </summary>
+    Dim v As Boolean
     Dim Connected_Device As vjUSB.CHDKPTP.CHDKPTPDevice
     Dim Session As vjUSB.CHDKPTPRemote.cSessionMN
     Dim VJPort2 As VJAuto.ClsMegReg

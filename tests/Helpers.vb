@@ -60,6 +60,7 @@ Public Module Helpers
         F.cmbMode.Items.AddRange({"Auto", "Manual", "Program", "Video", "3DHighRes", "EDIA", "360 Degree View", "DeepLook - 1 : Ring"})
         F.cmbProfile.Text = "LastUsed"
         F.txtDestination.Text = Pics
+        F.picPreview.Visible = True
         F.cmbMode.SelectedItem = Mode
         Run(F, "cmbMode_DropDownClosed", Nothing, Nothing)
         Return F
@@ -131,6 +132,22 @@ Public Module Helpers
     ''' </summary>
     Public Function Sent() As String
         Return File.ReadAllText(Ports & "/COM3")
+    End Function
+
+    ''' <summary>
+    ''' Waits until the file exists and has stopped growing, as after a program started without
+    ''' waiting has finished it.
+    ''' </summary>
+    Public Function Written(ByVal FileName As String, Optional ByVal Seconds As Double = 20) As Boolean
+        Dim Last As Long = -1
+        Return WaitFor(Function()
+                           If Not File.Exists(FileName) Then Return False
+                           Dim Now As Long = New FileInfo(FileName).Length
+                           If Now = Last Then Return True
+                           Last = Now
+                           Threading.Thread.Sleep(300)
+                           Return False
+                       End Function, Seconds)
     End Function
 
     Public Function PicSize(ByVal FileName As String) As Size

@@ -61,6 +61,7 @@ Public Module Helpers
         F.cmbProfile.Text = "LastUsed"
         F.txtDestination.Text = Pics
         F.picPreview.Visible = True
+        F.panelCapture.Enabled = True
         F.cmbMode.SelectedItem = Mode
         Run(F, "cmbMode_DropDownClosed", Nothing, Nothing)
         Return F

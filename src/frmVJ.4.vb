@@ -88,14 +88,14 @@ Partial Public Class frmVJ
 					' destination folder.
 					Dim tmpfile As String = "tmp.msk"
 					Dim fiii As String = ""
-					If chkLockTransparency.Checked = False Or Len(Dir("tmp.msk")) > 0 Then
+					If chkLockTransparency.Checked = False Or Len(Dir("tmp.msk")) = 0 Then
 						Kill(tmpfile)
 						fiii = FilesOnCam(0)
 						Session.DownloadAndDelete(fiii, tmpfile, True)
 					End If
 					tmpfile = "tmp2.msk"
 					Kill(tmpfile)
-					fiii = FilesOnCam(1)
+					fiii = FilesOnCam(FilesOnCam.Count - 1)
 					Session.DownloadAndDelete(fiii, tmpfile, True)
 					NormalizePic("tmp.msk", SaveAs, scrlZoom.value, -1, Session.CamType, False, NosFilesInSet, chkRotate.Checked)
 					If Len(Dir(SaveAs)) > 0 Then

@@ -52,6 +52,12 @@ Public Class CaptureTests
             Next
         End Using
         Assert.Equal(2, F.ThumbView1.Items.Count)
+        ' With the transparency locked, the backlit shot is kept and only the object is shot.
+        Dim Kept() As Byte = File.ReadAllBytes(Bin & "/tmp.msk")
+        F.chkLockTransparency.Checked = True
+        F.cmdCapture_Click(Nothing, Nothing)
+        Assert.True(File.Exists(Pics & "VJIMG0002.PNG"))
+        Assert.Equal(Kept, File.ReadAllBytes(Bin & "/tmp.msk"))
     End Sub
 
 End Class

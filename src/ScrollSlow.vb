@@ -87,7 +87,8 @@ Public Class ScrollSlow
     End Property
 
     Private Sub Bar_Scroll(ByVal sender As Object, ByVal e As ScrollEventArgs) Handles Bar.Scroll
-        If e.NewValue = e.OldValue Then Exit Sub
+        ' The end of a drag repeats the value already reported.
+        If e.Type = ScrollEventType.EndScroll Then Exit Sub
         RaiseEvent ValueChangedImmediate(e.NewValue)
         ' Each move starts the wait again, so only the last value of a quick run is reported.
         Delay.Stop()

@@ -437,8 +437,12 @@ Public Sub SaveThumbnailToDB(ByRef tRec As Recordset, ByVal Itm As ListViewItem)
  Dim thum As Image
  Dim Img As Image
  On Error Resume Next
- Img = Image.FromStream(New FileStream(Itm.Name, FileMode.Open, FileAccess.Read), False, False)
+ Dim FS As New FileStream(Itm.Name, FileMode.Open, FileAccess.Read)
+ Img = Image.FromStream(FS, False, False)
  thum = GetThumb(Img, CInt(R.Width - Me.pdB / 2), CInt(R.Height - Me.pdB / 2))
+ ' The picture file is closed once its thumbnail is made, so it can be changed or deleted.
+ If thum Is Img Then thum = New Bitmap(Img)
+ Img.Dispose() : FS.Dispose()
  If Err.Number Then
   Err.Clear()
   ' Unreadable files get a 1x1 placeholder that is cached as well, so they are not rescaled while

@@ -333,10 +333,12 @@ Public Class frmscreen
         Dim rImage As Image
 
         FN = Path.GetFullPath(FN)
-        ' The stream stays open because GDI+ needs it for the whole life of an image read from a
-        ' stream. The two False arguments turn off embedded colour management and up-front
-        ' validation of the image data.
-        rImage = Image.FromStream(New FileStream(FN, FileMode.Open, FileAccess.Read), False, False)
+        ' The picture is copied into a bitmap of its own and the file closed, so the file can be
+        ' changed while it is shown and the copy can be turned. The two False arguments turn off
+        ' embedded colour management and up-front validation of the image data.
+        Using FS As New FileStream(FN, FileMode.Open, FileAccess.Read)
+            rImage = New Bitmap(Image.FromStream(FS, False, False))
+        End Using
         Label1.Text = FN
 
         ' A picture larger than the form in either direction gets a box that fills the form, and

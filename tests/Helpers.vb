@@ -18,6 +18,8 @@ Public Module Helpers
     ''' </summary>
     Public Sub Fresh(Optional ByVal Controller As Boolean = True)
         If Answers IsNot Nothing Then Answers.Dispose()
+        ' As the program's start does.
+        Application.EnableVisualStyles()
         VJControl.My.MyProject.Forms.frmVJ = Nothing
         Dim Root As String = Path.Combine(Path.GetTempPath(), "vjtest")
         If Directory.Exists(Root) Then Directory.Delete(Root, True)

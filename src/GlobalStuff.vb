@@ -64,7 +64,6 @@ Public Module GlobalStuff
         Dim Width As Integer = Math.Abs(CInt(Val(Resolution)))
         If Width > 1 And Width <> Pic.Width Then
             Pic = New Bitmap(Pic, Width, CInt(Pic.Height * Width / Pic.Width))
-            If Mask IsNot Nothing Then Mask = New Bitmap(Mask, Pic.Width, Pic.Height)
         End If
         If Rotate Then
             Pic.RotateFlip(RotateFlipType.Rotate270FlipNone)
@@ -106,9 +105,9 @@ Public Module GlobalStuff
     ''' </summary>
     Private Function MergePics(ByVal Source As String, ByVal Count As Long) As Bitmap
         Dim Merged As Bitmap = LoadPic(Source & "1")
-        Dim Sum(Pixels(Merged).Length - 1) As Integer
+        Dim Sum(Merged.Width * Merged.Height * 4 - 1) As Integer
         For i As Integer = 1 To Count
-            Dim P() As Byte = Pixels(New Bitmap(LoadPic(Source & i.ToString), Merged.Width, Merged.Height))
+            Dim P() As Byte = Pixels(If(i = 1, Merged, New Bitmap(LoadPic(Source & i.ToString), Merged.Width, Merged.Height)))
             For k As Integer = 0 To P.Length - 1
                 Sum(k) += P(k)
             Next

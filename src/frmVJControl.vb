@@ -125,6 +125,7 @@ Partial Public Class frmVJ
 
             If MiscUse.Contains("27") Then
                 Session.CamProp.Is27MP = True
+                is27MP = True
             End If
 
             Select Case Session.CamProp.Dses

@@ -54,6 +54,8 @@ Public Class VJSerial
 
             Next
 
+            ' A port that did not answer is closed before the next one is tried.
+            ComP.Close()
         Next
         Return ""
     End Function
@@ -87,6 +89,7 @@ Public Class VJSerial
 
     Public Sub Disconnect()
         On Error Resume Next
+        ComP.Close()
         Me.Finalize()
 
     End Sub

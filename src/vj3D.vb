@@ -28,8 +28,8 @@ Public Class vj3D
 
   For i = 1 To Frames
   Next
-  ' Paths are quoted so that spaces survive; Pat is the path prefix and also the first argument.
-  Shell(Pat + "I:\MMBrowser4\RelCtrl """ + Pat + """ " + CStr(Frames) + " " + """" + Fil3D + """", AppWinStyle.MinimizedFocus)
+  ' Paths are quoted so that spaces survive; Pat is the first argument.
+  Shell("I:\MMBrowser4\RelCtrl """ + Pat + """ " + CStr(Frames) + " " + """" + Fil3D + """", AppWinStyle.MinimizedFocus)
 
   Dim bformat As BinaryFormatter
   Dim ff As System.IO.MemoryStream

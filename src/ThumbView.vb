@@ -54,7 +54,9 @@ Public Sub Clear()
  Me.BeginUpdate
  MyBase.Clear
  Me.EndUpdate
- Me.RequestedThumbs.Clear
+ SyncLock Me.RequestedThumbs
+  Me.RequestedThumbs.Clear
+ End SyncLock
 End Sub
 Public Class FileInfoNameComparator : Implements IComparer
  Private col As lvSortOrder = 0
@@ -177,16 +179,18 @@ End Function
   Me.SetStyle(ControlStyles.EnableNotifyMessage, True)
 
   ' A width of -2 sizes each column to fit its header.
+  ' Column n shows subitem n, so each column stands at its lvSortOrder value.
   Columns.Add("Filename", -2, HorizontalAlignment.Left) '0
-  Columns.Add("Size", -2, HorizontalAlignment.Left)     '1
-  Columns.Add("Date", -2, HorizontalAlignment.Left)     '2
-  Columns.Add("FullPath", -2, HorizontalAlignment.Left) '3
-  Columns.Add("KeyWords", -2, HorizontalAlignment.Left) '4
-  Columns.Add("Rating", -2, HorizontalAlignment.Left) '5
-  Columns.Add("Group", -2, HorizontalAlignment.Left) '6
-  Columns.Add("ImageWidth", -2, HorizontalAlignment.Left) '7
-  Columns.Add("ImageHeight", -2, HorizontalAlignment.Left) '8
-  Columns.Add("ImageFormat", -2, HorizontalAlignment.Left) '9
+  Columns.Add("Name", -2, HorizontalAlignment.Left)     '1
+  Columns.Add("Size", -2, HorizontalAlignment.Left)     '2
+  Columns.Add("Date", -2, HorizontalAlignment.Left)     '3
+  Columns.Add("FullPath", -2, HorizontalAlignment.Left) '4
+  Columns.Add("KeyWords", -2, HorizontalAlignment.Left) '5
+  Columns.Add("Rating", -2, HorizontalAlignment.Left) '6
+  Columns.Add("Group", -2, HorizontalAlignment.Left) '7
+  Columns.Add("ImageWidth", -2, HorizontalAlignment.Left) '8
+  Columns.Add("ImageHeight", -2, HorizontalAlignment.Left) '9
+  Columns.Add("ImageFormat", -2, HorizontalAlignment.Left) '10
 
   'Add any initialization after the InitializeComponent()call
 
@@ -246,7 +250,9 @@ End Function
    Else
     ' Queued on every paint until the worker sets Tag, so the same item can be queued more than
     ' once.
-    Me.RequestedThumbs.Add(e.Item)
+    SyncLock Me.RequestedThumbs
+     Me.RequestedThumbs.Add(e.Item)
+    End SyncLock
    End If
    e.Graphics.DrawRectangle(SystemPens.HotTrack, T)
    e.Graphics.FillRectangle(SystemBrushes.Highlight, S)
@@ -258,7 +264,9 @@ End Function
     Img = CType( e.Item.Tag,Image )
     e.Graphics.DrawImageUnscaled(Img, T.Left + Int((T.Width - Img.Width) / 2), T.Top + Int((T.Height - Img.Height) / 2))
    Else
-    Me.RequestedThumbs.Add(e.Item)
+    SyncLock Me.RequestedThumbs
+     Me.RequestedThumbs.Add(e.Item)
+    End SyncLock
    End If
    e.Graphics.DrawRectangle(SystemPens.ButtonShadow, T)
    e.Graphics.FillRectangle(SystemBrushes.ButtonFace, S)
@@ -292,6 +300,7 @@ End Function
   If reprXtime < 5 Then reprXtime = 1
 
   dyThumb = Db.OpenRecordset("tblThumbnailVJ", RecordsetTypeEnum.dbOpenTable)
+  If dyData IsNot Nothing Then dyData.Close()
   dyData = Db.OpenRecordset("select * from catalogue")
   dyThumb.Index = "IDPath"
 
@@ -302,13 +311,19 @@ End Function
    Rt = CType(E0.Current(), ListViewItem)
    If Me.BackWork1.CancellationPending = True Then Exit Do
    If Me.RequestedThumbs.Count Then
-    ' Drops the oldest requests so at most the newest 100 remain.
-    For X = 1 To Me.RequestedThumbs.Count - 100
-     Me.RequestedThumbs.Remove(1)
-    Next
+    ' The paint handler adds to the queue on the UI thread, so the worker reads and changes it
+    ' only under its lock. Drops the oldest requests so at most the newest 100 remain.
+    SyncLock Me.RequestedThumbs
+     For X = 1 To Me.RequestedThumbs.Count - 100
+      Me.RequestedThumbs.Remove(1)
+     Next
+    End SyncLock
     ' Walks backwards so Remove(X) does not shift entries that are still to be visited.
     For X = Me.RequestedThumbs.Count To 1 Step -1
-     Dim LI As ListViewItem = Me.RequestedThumbs(X)
+     Dim LI As ListViewItem
+     SyncLock Me.RequestedThumbs
+      LI = Me.RequestedThumbs(X)
+     End SyncLock
      If LI.Tag Is Nothing Then
       dyThumb.Seek("=", LI.Name)
       If dyThumb.NoMatch = True Then
@@ -328,7 +343,9 @@ End Function
         Me.RedrawItems(LI.Index, LI.Index, False)
        End If
       End If
-      Me.RequestedThumbs.Remove(X)
+      SyncLock Me.RequestedThumbs
+       Me.RequestedThumbs.Remove(X)
+      End SyncLock
      End If
     Next
    End If

@@ -333,11 +333,11 @@ Public Class frmscreen
         Dim rImage As Image
 
         FN = Path.GetFullPath(FN)
-        ' The picture is copied into a bitmap of its own and the file closed, so the file can be
-        ' changed while it is shown and the copy can be turned. The two False arguments turn off
-        ' embedded colour management and up-front validation of the image data.
-        Using FS As New FileStream(FN, FileMode.Open, FileAccess.Read)
-            rImage = New Bitmap(Image.FromStream(FS, False, False))
+        ' The picture is copied into a bitmap of its own and the file and its decoded image closed,
+        ' so the file can be changed while it is shown and the copy can be turned. The two False
+        ' arguments turn off embedded colour management and up-front validation of the image data.
+        Using FS As New FileStream(FN, FileMode.Open, FileAccess.Read), Src As Image = Image.FromStream(FS, False, False)
+            rImage = New Bitmap(Src)
         End Using
         Label1.Text = FN
 
@@ -360,7 +360,9 @@ Public Class frmscreen
         End If
 
 
-        ' The image is set last, so it first paints in a box already sized for it.
+        ' The image is set last, so it first paints in a box already sized for it. The picture shown
+        ' before is released.
+        If PicMain.Image IsNot Nothing Then PicMain.Image.Dispose()
         PicMain.Image = rImage
     End Sub
 

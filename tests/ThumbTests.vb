@@ -100,6 +100,11 @@ Public Class ThumbTests
         Dim F As VJControl.frmVJ = Shown()
         F.ThumbView1.lvSort(VJControl.ThumbView.lvSortOrder.lvsName)
         Assert.Equal("a.jpg b.jpg c.PNG", Names(F))
+        ' A new ThumbView in details view shows each value under its own header.
+        Dim T As New VJControl.ThumbView With {.View = View.Details}
+        T.AddFile(Pics & "a.jpg")
+        Dim Size As Integer = T.Columns.Cast(Of ColumnHeader).First(Function(C) C.Text = "Size").Index
+        Assert.Equal(CStr(New FileInfo(Pics & "a.jpg").Length), T.Items(0).SubItems(Size).Text)
         F.ThumbView1.lvSort(VJControl.ThumbView.lvSortOrder.lvsDate)
         Assert.Equal("c.PNG a.jpg b.jpg", Names(F))
     End Sub

@@ -21,7 +21,10 @@ Public Class ViewerTests
         Dim S As VJControl.frmscreen = VJControl.My.MyProject.Forms.frmscreen
         F.ThumbView1.FocusedItem = F.ThumbView1.Items(0)
         S.ShowPic(F.ThumbView1.FocusedItem.Name)
+        Dim Before As Image = S.PicMain.Image
         Key(S, Keys.PageUp)
+        ' The picture shown before is released.
+        Assert.Throws(Of ArgumentException)(Function() Before.Width)
         Assert.Equal(2, F.ThumbView1.FocusedItem.Index)
         Assert.Equal(F.ThumbView1.Items(2).Name, S.Label1.Text)
         Key(S, Keys.PageDown)

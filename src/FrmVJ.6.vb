@@ -78,8 +78,8 @@ Partial Public Class frmVJ
             Case "."c
                 ' A leading "=" is stripped first, so "=35" and "35" both mean zoom 35. The camera
                 ' is only re-zoomed, with the wait, when that value differs from the slider.
-                If Val(scrlZoom.value) <> Val(IIf(ZoomValue.Text.StartsWith("="), ZoomValue.Text.Substring(1), ZoomValue.Text)) Then
-                    scrlZoom.value = Val(IIf(ZoomValue.Text.StartsWith("="), ZoomValue.Text.Substring(1), ZoomValue.Text))
+                If Val(scrlZoom.value) <> Val(If(ZoomValue.Text.StartsWith("="), ZoomValue.Text.Substring(1), ZoomValue.Text)) Then
+                    scrlZoom.value = Val(If(ZoomValue.Text.StartsWith("="), ZoomValue.Text.Substring(1), ZoomValue.Text))
                     ' With DisableZoom set, only the slider moves and the camera zoom is left as
                     ' is.
                     If Not INIAccess.Settings.DisableZoom Then
@@ -142,6 +142,11 @@ Partial Public Class frmVJ
             FocusValue.Text = Session.ExecuteScript("return get_focus()", False)
             Call pvGetImage()
             DownloadAll(1, fdir & "M" & Format(i, "000") & ".jpg")
+            ' A frame that did not arrive ends the series, so no success is reported for it.
+            If Len(Dir(fdir & "M" & Format(i, "000") & ".jpg")) = 0 Then
+                SetStatus("Calibration failed at Zoom " & i)
+                Exit Sub
+            End If
             txtScript.Enabled = True
             txtScript.Refresh()
             Application.DoEvents()
@@ -378,7 +383,7 @@ Partial Public Class frmVJ
         sTemp = InputBox("New Value for Backlight for Transparency : BackLight Value", "AutoBL Value", Mid(lblAutoBL.Text, InStr(lblAutoBL.Text, ":") + 1))
         If sTemp = "" Then Exit Sub
         If Val(sTemp) = 0 Then Exit Sub
-        If Val(sTemp) > 250 Then sTemp = 255
+        If Val(sTemp) > 250 Then sTemp = 255 & Mid(sTemp, InStr(sTemp & ",", ","))
         Settings.BLAuto = Val(sTemp)
         If Settings.BLAuto > 250 Then Settings.BLAuto = 255
         INIAccess.INIWrite(IniFile, "General", "BackLight", Settings.BLAuto)
@@ -412,6 +417,7 @@ Partial Public Class frmVJ
                 If Not rotated Is Nothing Then
                     e.Graphics.DrawImage(rotated, 60, 0, Display_Width - 120, Display_Height)
                 End If
+                rotated.Dispose()
             Else
                 If Not Live_Image Is Nothing Then
                     e.Graphics.DrawImage(Live_Image, 0, 0, Display_Width, Display_Height)
@@ -424,6 +430,7 @@ Partial Public Class frmVJ
         Dim blackPen As New Pen(Color.AntiqueWhite, 0.1)
         ' Draw rectangle to screen.
         e.Graphics.DrawRectangle(blackPen, New Rectangle(0.4 * Display_Width, 0.4 * Display_Height, 0.2 * Display_Width, 0.2 * Display_Height))
+        blackPen.Dispose()
 
         If Not Live_Overlay Is Nothing Then
             ' The overlay is drawn last so it sits above the image and the centre box.

@@ -18,6 +18,7 @@ Public Class frmWait
         If Not (Connected_Device Is Nothing) Then
             frmVJ.Show()
             Me.Close()
+            Exit Sub
         End If
         tmrConnect.Enabled = True
     End Sub

@@ -184,8 +184,8 @@ Partial Public Class frmVJ
             System.Threading.Thread.Sleep(5000)
             SetStatus("Capture Failed .... No Data Received - Error -n" & _
                "Capture" & vbCrLf & Session.CamProp.Serial.ToString())
-            ChkDses = False
-            finished = False
+            ChkDses = True
+            finished = True
         End If
         ChkDses = finished
     End Function
@@ -202,7 +202,7 @@ Partial Public Class frmVJ
             cmbMode_DropDownClosed(sender, e)
             ad = True
         End If
-        If ChkDses() > 0 Then Exit Sub
+        If ChkDses() Then Exit Sub
         ' EHQ on a 27 MP camera takes three frames per press, and all three are downloaded.
         If cmbResolution.Text.StartsWith("EHQ") And is27MP = True Then
             Dim Images As Long
@@ -259,6 +259,7 @@ Partial Public Class frmVJ
                 Session.WaitForIdle()
                 DownloadAll(-2, "")
                 SetStatus("")
+                setKeepAlive(1)
                 DisablePanel(False)
             Else
                 DisablePanel(True)

@@ -218,6 +218,8 @@ Partial Public Class frmVJ
 						End If
 
 				End Select
+				' A burst has used up its listed files, so the loop stops here.
+				If NosFilesInSet > 1 Then Exit For
 			End If
 		Next
 	End Sub
@@ -371,7 +373,7 @@ Partial Public Class frmVJ
         INIAccess.INIWrite(IniFile, SettingName, "AutoEnhance2", AutoEnhance2.Checked)
         INIAccess.INIWrite(IniFile, SettingName, "ShowCurrentThumbsOnly", ChkCurrentOnly.CheckState)
 
-        INIAccess.INIWrite(IniFile, SettingName, "LEDARM", LEDarm.BackColor.ToString())
+        INIAccess.INIWrite(IniFile, SettingName, "LEDARM", LEDarm.BackColor.R)
         INIAccess.INIWrite(IniFile, SettingName, "BackLight", ScrollBL.value)
         INIAccess.INIWrite(IniFile, SettingName, "LeftTopLight", ScrollLT.value)
         INIAccess.INIWrite(IniFile, SettingName, "LeftBottomLight", ScrollLB.value)

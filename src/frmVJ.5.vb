@@ -36,7 +36,7 @@ Partial Public Class frmVJ
 
          setKeepAlive(False)
          ' Capture starts only while the button shows "Cap 3D".
-         If cmdCapture3D.Text <> "Cap 3D" Then Exit Sub
+         If cmdCapture3D.Text <> "Cap 3D" Then setKeepAlive(True) : Exit Sub
          If cmbMode.Text = "Video" Or cmbMode.Text = "360 Degree View" Then
             Dim sec As Int64
             If cmbMode.Text = "360 Degree View" Then
@@ -47,9 +47,10 @@ Partial Public Class frmVJ
                ' and the check below leaves.
                sec = CInt(InputBox("Enter Seconds To Record For - 0 will Cancel", "Generating High Resolution " + cmbMode.Text, "0"))
             End If
-            If Val(sec) = 0 Then Exit Sub
+            If Val(sec) = 0 Then setKeepAlive(True) : Exit Sub
             If sec > 300 Then
                MsgBox("300(seconds) Is the max currently available")
+               setKeepAlive(True)
                Exit Sub
             End If
             Dim Res As MsgBoxResult = MsgBox("Start Rotation ..." + vbNewLine + "Press Ok To Start Capture For " & sec & " seconds", MsgBoxStyle.OkCancel)
@@ -218,6 +219,7 @@ Partial Public Class frmVJ
    End Sub
 
    Private Sub txtScript_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtScript.KeyPress
+      If Session Is Nothing Then Exit Sub
       Dim ch As Char
       ch = e.KeyChar
       If ch = vbCr Then
@@ -451,11 +453,11 @@ Partial Public Class frmVJ
       ChDir(Pat)
       MkDir(txtDestination.Text & fname & "")
       SetStatus("Creating Image Sequence ....")
-      Shell("ffmpeg -i " & movFile & " -q:v 0 -frames 290 " & txtDestination.Text & fname & "\frame%d.jpg", AppWinStyle.Hide, True)
+      Shell("ffmpeg -i " & Chr(34) & movFile & Chr(34) & " -q:v 0 -frames 290 " & Chr(34) & txtDestination.Text & fname & "\frame%d.jpg" & Chr(34), AppWinStyle.Hide, True)
       SetStatus("Adjusting Sequence ....")
-      Shell("ccfld.exe " & txtDestination.Text & fname & "", AppWinStyle.NormalFocus, True)
+      Shell("ccfld.exe " & Chr(34) & txtDestination.Text & fname & Chr(34), AppWinStyle.NormalFocus, True)
       SetStatus("Creating Output Video" & txtDestination.Text & fname & "-out.mov")
-      Shell("ffmpeg -i " & txtDestination.Text & fname & "\frame%d.jpg -y -q:v 0 -frames 290 -vf  " + Chr(34) + "unsharp" + Chr(34) + " " & txtDestination.Text & fname & "-out.mov", AppWinStyle.Hide, True)
+      Shell("ffmpeg -i " & Chr(34) & txtDestination.Text & fname & "\frame%d.jpg" & Chr(34) & " -y -q:v 0 -frames 290 -vf  " + Chr(34) + "unsharp" + Chr(34) + " " & Chr(34) & txtDestination.Text & fname & "-out.mov" & Chr(34), AppWinStyle.Hide, True)
       SetStatus("Ready! ")
    End Sub
 
@@ -495,10 +497,10 @@ Partial Public Class frmVJ
             SetStatus("ReOrienting..." & fname)
             ' The crop geometry is in landscape coordinates, so the crop must come before the
             ' rotation. 800x720 from x=240 becomes 720x800 after rotating by -90.
-            Shell(Pat & "plugins\gm\gm.exe mogrify -crop 800x720+240+0 " & OutDir & "\*.jpg" & "", AppWinStyle.Hide, True)
+            Shell(Pat & "plugins\gm\gm.exe mogrify -crop 800x720+240+0 " & Chr(34) & OutDir & "\*.jpg" & Chr(34), AppWinStyle.Hide, True)
             Application.DoEvents()
             WaitALittle(1)
-            Shell(Pat & "plugins\gm\gm.exe mogrify -rotate -90 " & OutDir & "\*.jpg" & "", AppWinStyle.Hide, True)
+            Shell(Pat & "plugins\gm\gm.exe mogrify -rotate -90 " & Chr(34) & OutDir & "\*.jpg" & Chr(34), AppWinStyle.Hide, True)
          End If
       End If
       ' M0000 is sent before gen3d starts and m0000 after the recording is deleted.

@@ -540,6 +540,7 @@ Partial Public Class frmVJ
 
 
             NmyBitmap.Save(Path3D + "\frame" & Argh & ".jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+            NmyBitmap.Dispose()
 
             Argh = Argh + 1
             If Argh > 250 Then

@@ -16,6 +16,11 @@ Public Class CaptureTests
         Assert.Equal(Path.GetFullPath(Pics & "VJIMG0002.JPG"), F.ThumbView1.Items(F.ThumbView1.Items.Count - 1).Name)
         Assert.True(File.Exists(F.txtCopyTo.Text & "/VJIMG0002.JPG"))
         Assert.Empty(Directory.GetFiles(Card, "*", SearchOption.AllDirectories))
+        ' A camera in state 5 reports the failure and nothing is shot.
+        Session(F).CamProp.Dses = 5
+        F.cmdCapture_Click(Nothing, Nothing)
+        Assert.False(File.Exists(Pics & "VJIMG0003.JPG"))
+        Assert.StartsWith("Capture Failed", F.lblCameraStatus.Text)
     End Sub
 
     <Fact>

@@ -20,6 +20,11 @@ Public Class ControlTests
         Run(F, "ZoomValue_KeyPress", F.ZoomValue, New KeyPressEventArgs("."c))
         Assert.Equal(9, Session(F).Zoom)
         Assert.True(File.Exists(Pics & "VJIMG0001.JPG"))
+        ' "." in an empty box: zoom 0, then the capture.
+        F.ZoomValue.Text = ""
+        Run(F, "ZoomValue_KeyPress", F.ZoomValue, New KeyPressEventArgs("."c))
+        Assert.Equal(0, Session(F).Zoom)
+        Assert.True(File.Exists(Pics & "VJIMG0002.JPG"))
         Run(F, "ZoomValue_KeyPress", F.ZoomValue, New KeyPressEventArgs("-"c))
         Assert.True(F.AutoEnhance2.Checked)
         F.AutoFocus.Checked = False
@@ -38,8 +43,10 @@ Public Class ControlTests
         Answer(DialogResult.Yes)
         F.cmbTv.SelectedIndex = 2
         F.cmbISO.SelectedIndex = 1
+        Run(F, "LEDarm_Click", Nothing, Nothing)
         F.cmbProfile.Text = "Rings"
         Run(F, "cmdAddProfile_Click", Nothing, Nothing)
+        Run(F, "LEDarm_Click", Nothing, Nothing)
         Dim Tv As String = F.cmbTv.Text
         F.cmbTv.SelectedIndex = 0
         F.cmbISO.SelectedIndex = 0
@@ -48,6 +55,7 @@ Public Class ControlTests
         Assert.Equal(Tv, F.cmbTv.Text)
         Assert.Equal(Tv, Session(F).TV)
         Assert.Equal(F.cmbISO.Items(1), Session(F).ISO)
+        Assert.Equal(Color.FromArgb(255, 255, 255), F.LEDarm.BackColor)
         Run(F, "cmdDeleteProfile_Click", Nothing, Nothing)
         Assert.DoesNotContain("Rings", F.cmbProfile.Items.Cast(Of String))
         Assert.DoesNotContain("Profile-Rings", INIAccess.GetINISectionNames(Bin & "/VJControl.ini", 1000))
@@ -69,6 +77,9 @@ Public Class ControlTests
         Assert.False(Session(F).Connected)
         Run(F, "Button2_Click", Nothing, Nothing)
         Assert.Null(Session(F))
+        ' Enter in the script box with no camera leaves the last reply.
+        Run(F, "txtScript_KeyPress", F.txtScript, New KeyPressEventArgs(ChrW(13)))
+        Assert.Equal("1234", F.scriptOutput.Text)
         Assert.True(F.tmrConnect.Enabled)
         F.tmrConnect.Enabled = False
     End Sub

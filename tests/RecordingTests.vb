@@ -51,7 +51,10 @@ Public Class RecordingTests
         Fresh()
         Record("EDIA")
         Assert.True(Written(Pics & "VJIMG0001.JWL"))
+        ' Into a folder whose name holds a space.
         Fresh()
+        Pics = Pics.Replace("pics", "360 pics")
+        Directory.CreateDirectory(Pics)
         Record("360 Degree View")
         Assert.True(File.Exists(Pics & "VJIMG0001.MOV"))
         Assert.NotEmpty(Directory.GetFiles(Pics & "VJIMG0001", "frame*.jpg"))

@@ -2,9 +2,6 @@ Option Compare Text
 
 Imports VJControl.GlobalStuff
 Imports VJControl.modTest
-Imports VJControl.HandheldStuff
-Imports VJControl.frmVJ_HR3D
-Imports VJControl.frmVJ_Panorama
 Imports System.IO
 Imports System.IO.Ports
 Imports vjUSB

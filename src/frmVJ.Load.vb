@@ -1,12 +1,10 @@
 Option Compare Text
 Imports vjUSB
 Imports LibUsbDotNet
-Imports LibUsbDotNet.Main
 Imports System.Runtime.InteropServices
 Imports System.IO.Ports
 Imports VJAuto
 Imports System.Text
-Imports GraphicsMagick
 
 Partial Public Class frmVJ
     Inherits System.Windows.Forms.Form

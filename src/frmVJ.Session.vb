@@ -5,15 +5,12 @@ Imports System.Threading
 Imports System.Security.Cryptography
 Imports vjUSB.CHDKPTPRemote.cSession
 Imports vjUSB.CHDKPTPRemote
-Imports vjUSB.vjusb
-Imports LibUsbDotNet.DeviceNotify
 Imports System.IO.Ports
 Imports System.Threading.Thread
 Imports vjUSB.CHDKPTP
 Imports System.Runtime.InteropServices.Marshal
 Imports System.Runtime.InteropServices
 Imports vjUSB.CHDKPTPRemote.cProp
-Imports GraphicsMagick
 Imports VJControl.INIAccess
 Imports VJAuto
 

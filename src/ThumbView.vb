@@ -97,7 +97,7 @@ End Class
 Public Function AddFile(ByVal Fn As String)
  ' The worker sets Tag and redraws items from its own thread, so cross-thread checks are switched
  ' off for every control.
- System.Windows.Forms.control.CheckForIllegalCrossThreadCalls = False
+ System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
  Dim FInfo As IO.FileInfo = FileIO.FileSystem.GetFileInfo(Fn)
  Dim It As ListViewItem = Me.Items.Add(FInfo.FullName, FInfo.Name, "")
  It.SubItems.Add(FInfo.Name) '1
@@ -115,24 +115,23 @@ Public Function AddFile(ByVal Fn As String)
  ' clear IsBusy.
  While Me.BackWork1.IsBusy
   Me.BackWork1.CancelAsync()
-  System.Windows.Forms.application.DoEvents()
+  System.Windows.Forms.Application.DoEvents()
  End While
  Try
   Me.BackWork1.RunWorkerAsync()
  Catch
   While Me.BackWork1.IsBusy
    Me.BackWork1.CancelAsync()
-   System.Windows.Forms.application.DoEvents()
+   System.Windows.Forms.Application.DoEvents()
   End While
   Me.BackWork1.RunWorkerAsync()
  End Try
  Return 0
 End Function
 Public Function AddFolder(ByVal Folder As String)
-  Dim coun As Integer = 0
- System.Windows.Forms.control.CheckForIllegalCrossThreadCalls = False
+ System.Windows.Forms.Control.CheckForIllegalCrossThreadCalls = False
  If Me.BackWork1.IsBusy Then Me.BackWork1.CancelAsync()
- System.Windows.Forms.application.DoEvents()
+ System.Windows.Forms.Application.DoEvents()
  ' An empty folder name returns 1000 and adds nothing.
  If Folder = "" Then Return 1000
  Folder = IO.Path.GetFullPath(Folder)
@@ -143,7 +142,6 @@ Public Function AddFolder(ByVal Folder As String)
  Dim it As System.Windows.Forms.ListViewItem
  Dim ILI As FFileInfo.FILE_INFO
  For Each ILI In IList
-  coun += 1
   it = Me.Items.Add(ILI.FullPath, ILI.Filename, "")
   it.SubItems.Add(ILI.Filename) '1
   it.SubItems.Add(ILI.FileSize) '2
@@ -159,14 +157,14 @@ Public Function AddFolder(ByVal Folder As String)
  Next
  While Me.BackWork1.IsBusy
   Me.BackWork1.CancelAsync()
-  System.Windows.Forms.application.DoEvents()
+  System.Windows.Forms.Application.DoEvents()
  End While
  Try
   Me.BackWork1.RunWorkerAsync()
  Catch
   While Me.BackWork1.IsBusy
    Me.BackWork1.CancelAsync()
-   System.Windows.Forms.application.DoEvents()
+   System.Windows.Forms.Application.DoEvents()
   End While
   Me.BackWork1.RunWorkerAsync()
  End Try
@@ -289,11 +287,8 @@ End Function
  ''' </summary>
  Private Sub BackWork1_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackWork1.DoWork
   On Error Resume Next
-  Dim B As Long = Now.Ticks
-  Dim A1 As Date = Now
   Dim X As Integer
   Dim Coun As Integer
-  Dim R As New Rectangle(0, 0, Me.TileSize.Width - Me.pdH - 4, Me.TileSize.Height - Me.TH - Me.pdV - 4)
   ' Progress goes out about 20 times per run. Example: 1000 items gives 50, so a message every 51
   ' items; under 100 items it goes out every other item.
   Dim reprXtime As Integer = (Me.Items.Count / 20)
@@ -414,9 +409,7 @@ End Function
    Dim GR As Graphics = Graphics.FromImage(BMP)
    GR.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
    GR.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.None
-   Dim L As Integer = 0
-   Dim T As Integer = 0
-   GR.DrawImage(Img, L, T, NW, NH)
+   GR.DrawImage(Img, 0, 0, NW, NH)
    GR.Dispose()
    Return BMP
   Else
@@ -447,8 +440,6 @@ End Property
 ''' </summary>
 Public Sub SaveThumbnailToDB(ByRef tRec As Recordset, ByVal Itm As ListViewItem)
  Dim MS As New MemoryStream
- Dim L As Integer = 0
- Dim T As Integer = 0
  ' Example: tile 120x140, TH 16 gives 116x110, and the pdB/2 margin makes the target 115x109.
  Dim R As New Rectangle(0, 0, Me.TileSize.Width - Me.pdH - 4, Me.TileSize.Height - Me.TH - Me.pdV - 4)
  Dim thum As Image

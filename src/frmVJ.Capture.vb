@@ -335,8 +335,6 @@ Partial Public Class frmVJ
         End If
         Dim FileName As String
         Dim FileType As String
-        Dim DLFilename As String
-        Dim tmpPicFile As String
         FileName = ""
         FileName = GetNewFileName(".tif")
         FileType = "jpg"
@@ -352,12 +350,10 @@ Partial Public Class frmVJ
             Application.DoEvents()
         End If
         Dim DLFile As String
-        Dim DestinationDL As String
         Session.DeleteAll()
         ' The destination text is joined directly to file names, so it must end with a path
         ' separator.
         DLFile = txtDestination.Text & "vjtemp.dl"
-        DestinationDL = txtDestination.Text
         Kill(DLFile)
         Kill(txtDestination.Text & "vjtemp*." & FileType)
         Kill(DLFile & "*")

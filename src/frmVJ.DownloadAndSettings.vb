@@ -123,7 +123,7 @@ Partial Public Class frmVJ
 						If cmbResolution.Text.StartsWith("Force") Then
 							' The value passed is the text from index 8 onward, so "Force" entries
 							' must put it at that position.
-							NormalizePic(DLFile, SaveAs, scrlZoom.value, cmbResolution.Text.Substring(8), Session.CamType, AutoEnhance.Checked, 1, CBool(chkRotate.CheckState))
+							NormalizePic(DLFile, SaveAs, scrlZoom.value, cmbResolution.Text.Substring(8), Session.CamType, AutoEnhance.Checked, 1, chkRotate.Checked)
 						ElseIf cmbResolution.Text.StartsWith("EHQ") Then
 							SetStatus("Developing Digital Negative...")
 							' Index 3 skips the "EHQ" prefix.
@@ -288,7 +288,6 @@ Partial Public Class frmVJ
                 ' Removing an item shrinks SelectedItems, so index 0 is always the next one. The
                 ' loop ends when none are left.
                 Do Until ThumbView1.SelectedItems.Count = 0
-                    Dim sNm As String = ThumbView1.SelectedItems(0).Name
                     Kill(ThumbView1.SelectedItems(0).Name)
                     ThumbView1.Items.Remove(ThumbView1.SelectedItems(0))
                 Loop

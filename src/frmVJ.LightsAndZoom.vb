@@ -379,7 +379,6 @@ Partial Public Class frmVJ
     Private Sub lblAutoBL_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblAutoBL.DoubleClick
         On Error Resume Next
         Dim sTemp As String
-        sTemp = Settings.BLAuto
         sTemp = InputBox("New Value for Backlight for Transparency : BackLight Value", "AutoBL Value", Mid(lblAutoBL.Text, InStr(lblAutoBL.Text, ":") + 1))
         If sTemp = "" Then Exit Sub
         If Val(sTemp) = 0 Then Exit Sub

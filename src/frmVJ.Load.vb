@@ -116,10 +116,7 @@ Partial Public Class frmVJ
             ' found.
             VJPort2.FindVJ("")
 
-            Dim VJP As Long = 0
-            VJP = VJPort2.VJPort
-
-            If VJP > 0 Then
+            If VJPort2.VJPort > 0 Then
 
                 lblStatus.Text = "Found : COM" & VJPort2.VJPort
                 lblStatus.Tag = VJPort2.VJPort
@@ -136,11 +133,7 @@ Partial Public Class frmVJ
                 ' The port from the settings file is used directly, skipping FindVJ.
                 VJPort2.VJPort = CInt(Val(UseAuto))
 
-                Dim VJP As Long = 0
-
-                VJP = VJPort2.VJPort
-
-                If VJP > 0 Then
+                If VJPort2.VJPort > 0 Then
 
                     lblStatus.Text = "Found : COM" & VJPort2.VJPort
                     lblStatus.Tag = VJPort2.VJPort

@@ -16,7 +16,6 @@ Partial Public Class frmVJ
 
    Private Sub cmdCapture3D_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCapture3D.Click
       On Error Resume Next
-      Dim X As Int64
       Dim dl() As Object
 
       If cmbMode.SelectedItem.ToString.StartsWith("DeepLook") Then
@@ -24,7 +23,6 @@ Partial Public Class frmVJ
          panelCapture.Enabled = False
          setKeepAlive(False)
          lblCameraStatus.Visible = True
-         X = Mid(cmbMode.SelectedItem.ToString, 12, 1)
          ' The leading comma leaves dl(0) empty, so fields start at dl(1), and the trailing zeros
          ' pad short input. For example, "3,5" gives dl(1)=3, dl(2)=5 and dl(3) to dl(5)=0.
          dl = Split("," + txtDL.Text + ",0,0,0,0,0", ",")

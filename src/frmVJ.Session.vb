@@ -547,7 +547,7 @@ Partial Public Class frmVJ
                 Mode3D = 0
                 cmdCapture3D.Text = "Cap 3D"
                 Dim RetNewFileName As String = GetNewFileName(".JWL")
-                Shell(Pat + "gen3d.exe " + Chr(34) + Path3D & "\frame" + Chr(34) + " 249 " + Chr(34) + RetNewFileName + Chr(34), 2, False)
+                Shell(Pat + "gen3d.exe " + Chr(34) + Path3D & "\frame" + Chr(34) + " 249 " + Chr(34) + RetNewFileName + Chr(34), AppWinStyle.MinimizedFocus, False)
                 panelCapture.Enabled = True
 
                 Argh = 0

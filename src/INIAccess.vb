@@ -9,7 +9,7 @@ Public Module INIAccess
     ''' <summary>
     ''' The program's own ini file, VJControl.ini beside the executable. frmVJ sets it on start.
     ''' </summary>
-    Public iniFile As String
+    Public IniFile As String
 
     ''' <summary>
     ''' Values frmVJ loads once from the General and ControlCommands sections.

@@ -50,7 +50,7 @@ Public Class ThumbView
 ''' <summary>
 ''' Clearing the queue as well keeps the worker from loading thumbnails for items that are gone.
 ''' </summary>
-Public Sub Clear()
+Public Shadows Sub Clear()
  Me.BeginUpdate
  MyBase.Clear
  Me.EndUpdate
@@ -58,7 +58,7 @@ Public Sub Clear()
   Me.RequestedThumbs.Clear
  End SyncLock
 End Sub
-Public Class FileInfoNameComparator : Implements IComparer
+Public Class ColumnComparator : Implements IComparer
  Private col As lvSortOrder = 0
  Private order As SortOrder = SortOrder.Ascending
  Public Sub New()
@@ -291,8 +291,8 @@ End Function
   Dim Coun As Integer
   ' Progress goes out about 20 times per run. Example: 1000 items gives 50, so a message every 51
   ' items; under 100 items it goes out every other item.
-  Dim reprXtime As Integer = (Me.Items.Count / 20)
-  If reprXtime < 5 Then reprXtime = 1
+  Dim ReportEvery As Integer = (Me.Items.Count / 20)
+  If ReportEvery < 5 Then ReportEvery = 1
 
   dyThumb = Db.OpenRecordset("tblThumbnailVJ", RecordsetTypeEnum.dbOpenTable)
   If dyData IsNot Nothing Then dyData.Close()
@@ -346,7 +346,7 @@ End Function
    End If
 
    Coun += 1
-   If Coun > reprXtime Then
+   If Coun > ReportEvery Then
     RaiseEvent ProgressMsg(Rt.Index, Me.Items.Count, Rt.Name)
     Coun = 0
    End If
@@ -471,7 +471,7 @@ End Sub
 Public Sub lvSort(ByVal sortCol As lvSortOrder)
 
  ' Setting the sorter sorts at once, always ascending.
- Me.ListViewItemSorter = New ThumbView.FileInfoNameComparator(sortCol, SortOrder.Ascending)
+ Me.ListViewItemSorter = New ThumbView.ColumnComparator(sortCol, SortOrder.Ascending)
 
 End Sub
 End Class

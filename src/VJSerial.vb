@@ -78,8 +78,8 @@ Public Class VJSerial
 
     Private Sub wait(ByVal QSecs As Integer)
         ' wait(5) runs 51 passes of 25 ms, about 1.3 s, pumping UI messages.
-        Dim Fors As Integer = QSecs * 10
-        For k As Integer = 0 To Fors
+        Dim Passes As Integer = QSecs * 10
+        For k As Integer = 0 To Passes
             System.Threading.Thread.Sleep(25)
             Application.DoEvents()
         Next

@@ -190,7 +190,7 @@ Partial Public Class frmVJ
         ChkDses = finished
     End Function
 
-    Dim ad As Boolean
+    Dim ModeApplied As Boolean
     Public Sub cmdCapture_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCapture.Click
         On Error Resume Next
         If Session Is Nothing Then
@@ -198,9 +198,9 @@ Partial Public Class frmVJ
         End If
         ' On the first click only, pushes the selected mode and exposure to the camera, even if
         ' the mode list was never closed.
-        If Not ad Then
+        If Not ModeApplied Then
             cmbMode_DropDownClosed(sender, e)
-            ad = True
+            ModeApplied = True
         End If
         If ChkDses() Then Exit Sub
         ' EHQ on a 27 MP camera takes three frames per press, and all three are downloaded.
@@ -380,9 +380,9 @@ Partial Public Class frmVJ
         End If
 
         Session.SetFocusMode(cSession.FocusMode.Manual)
-        Dim temp As Boolean
+        Dim FocusWasLocked As Boolean
         ' Saved here and restored at the end of the stack.
-        temp = chkLockFocus.Checked
+        FocusWasLocked = chkLockFocus.Checked
 
         ' With the defaults, 2200 - 2*75 = 2050, so the loop shoots at 2050, 2125 … 2650. That is
         ' Iterations + 1 = 9 frames.
@@ -467,6 +467,6 @@ Partial Public Class frmVJ
         Kill(txtDestination.Text & "vjtemp*.*")
         Kill(txtDestination.Text & "*.dl")
         Session.SetFocusMode(cSession.FocusMode.Auto)
-        chkLockFocus.Checked = temp
+        chkLockFocus.Checked = FocusWasLocked
     End Sub
 End Class

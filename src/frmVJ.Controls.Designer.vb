@@ -10,7 +10,7 @@ Partial Class frmVJ
     Friend WithEvents cmbTray As System.Windows.Forms.ComboBox
     Friend WithEvents txtDestination As System.Windows.Forms.TextBox
     Friend WithEvents cmdBrowse As System.Windows.Forms.Button
-    Friend WithEvents EwalWB As System.Windows.Forms.Button
+    Friend WithEvents EvalWB As System.Windows.Forms.Button
     Friend WithEvents tmrPreview As System.Windows.Forms.Timer
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label

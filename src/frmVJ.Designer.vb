@@ -17,7 +17,7 @@ Partial Class frmVJ
         Me.cmbTray = New System.Windows.Forms.ComboBox()
         Me.txtDestination = New System.Windows.Forms.TextBox()
         Me.cmdBrowse = New System.Windows.Forms.Button()
-        Me.EwalWB = New System.Windows.Forms.Button()
+        Me.EvalWB = New System.Windows.Forms.Button()
         Me.tmrPreview = New System.Windows.Forms.Timer(Me.components)
         Me.Label1 = New System.Windows.Forms.Label()
         Me.Label2 = New System.Windows.Forms.Label()
@@ -193,15 +193,15 @@ Partial Class frmVJ
         Me.cmdBrowse.Text = "Path"
         Me.cmdBrowse.UseVisualStyleBackColor = True
         '
-        'EwalWB
+        'EvalWB
         '
-        Me.EwalWB.Location = New System.Drawing.Point(4, 37)
-        Me.EwalWB.Margin = New System.Windows.Forms.Padding(4)
-        Me.EwalWB.Name = "EwalWB"
-        Me.EwalWB.Size = New System.Drawing.Size(33, 25)
-        Me.EwalWB.TabIndex = 33
-        Me.EwalWB.Text = "WB"
-        Me.EwalWB.UseVisualStyleBackColor = True
+        Me.EvalWB.Location = New System.Drawing.Point(4, 37)
+        Me.EvalWB.Margin = New System.Windows.Forms.Padding(4)
+        Me.EvalWB.Name = "EvalWB"
+        Me.EvalWB.Size = New System.Drawing.Size(33, 25)
+        Me.EvalWB.TabIndex = 33
+        Me.EvalWB.Text = "WB"
+        Me.EvalWB.UseVisualStyleBackColor = True
         '
         'tmrPreview
         '
@@ -373,7 +373,7 @@ Partial Class frmVJ
         Me.panelCapture.Controls.Add(Me.Label2)
         Me.panelCapture.Controls.Add(Me.cmdCapture)
         Me.panelCapture.Controls.Add(Me.Label1)
-        Me.panelCapture.Controls.Add(Me.EwalWB)
+        Me.panelCapture.Controls.Add(Me.EvalWB)
         Me.panelCapture.Enabled = False
         Me.panelCapture.Location = New System.Drawing.Point(7, 378)
         Me.panelCapture.Margin = New System.Windows.Forms.Padding(4)

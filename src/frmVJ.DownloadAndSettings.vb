@@ -84,16 +84,16 @@ Partial Public Class frmVJ
 					' Both mask files use relative paths in the working directory, not in the
 					' destination folder.
 					Dim tmpfile As String = "tmp.msk"
-					Dim fiii As String = ""
+					Dim CamFile As String = ""
 					If chkLockTransparency.Checked = False Or Len(Dir("tmp.msk")) = 0 Then
 						Kill(tmpfile)
-						fiii = FilesOnCam(0)
-						Session.DownloadAndDelete(fiii, tmpfile, True)
+						CamFile = FilesOnCam(0)
+						Session.DownloadAndDelete(CamFile, tmpfile, True)
 					End If
 					tmpfile = "tmp2.msk"
 					Kill(tmpfile)
-					fiii = FilesOnCam(FilesOnCam.Count - 1)
-					Session.DownloadAndDelete(fiii, tmpfile, True)
+					CamFile = FilesOnCam(FilesOnCam.Count - 1)
+					Session.DownloadAndDelete(CamFile, tmpfile, True)
 					NormalizePic("tmp.msk", SaveAs, scrlZoom.value, -1, Session.CamType, False, NosFilesInSet, chkRotate.Checked)
 					If Len(Dir(SaveAs)) > 0 Then
 						ThumbView1.AddFile(SaveAs)
@@ -103,14 +103,14 @@ Partial Public Class frmVJ
 					End If
 					' A PNG, and a "-back.jpg" next to it, are listed only if they exist after
 					' normalizing.
-					Dim fbackjpg As String = Replace(SaveAs, ".JPG", ".PNG", , , vbTextCompare)
-					If Len(Dir(fbackjpg)) > 0 Then
-						ThumbView1.AddFile(fbackjpg)
+					Dim PngFile As String = Replace(SaveAs, ".JPG", ".PNG", , , vbTextCompare)
+					If Len(Dir(PngFile)) > 0 Then
+						ThumbView1.AddFile(PngFile)
 						ThumbView1.Items(ThumbView1.Items.Count - 1).EnsureVisible()
 						ThumbView1.Items(ThumbView1.Items.Count - 1).Selected = True
 						ThumbView1.Items(ThumbView1.Items.Count - 1).Focused = True
-						If Len(Dir(Replace(fbackjpg, ".png", "-back.jpg", , , vbTextCompare))) > 0 Then
-							ThumbView1.AddFile(Replace(fbackjpg, ".png", "-back.jpg", , , vbTextCompare))
+						If Len(Dir(Replace(PngFile, ".png", "-back.jpg", , , vbTextCompare))) > 0 Then
+							ThumbView1.AddFile(Replace(PngFile, ".png", "-back.jpg", , , vbTextCompare))
 						End If
 					End If
 					' The set has used up both listed files, so the loop stops here.
@@ -251,12 +251,12 @@ Partial Public Class frmVJ
 	End Sub
 	Private Sub LoadProfiles()
         On Error Resume Next
-        Dim sStr() As String = INIAccess.GetINISectionNames(IniFile, 1000)
-		For ii As Long = 0 To sStr.Length - 1
+        Dim Sections() As String = INIAccess.GetINISectionNames(IniFile, 1000)
+		For ii As Long = 0 To Sections.Length - 1
 			' Only sections named "Profile-<name>" become profiles, so "Profile-Shoes" shows as
 			' "Shoes".
-			If (sStr(ii).StartsWith("Profile-")) Then
-				cmbProfile.Items.Add(sStr(ii).Substring(8))
+			If (Sections(ii).StartsWith("Profile-")) Then
+				cmbProfile.Items.Add(Sections(ii).Substring(8))
 			End If
 		Next
 	End Sub
@@ -414,9 +414,9 @@ Partial Public Class frmVJ
         AutoEnhance2.Checked = CBool(INIAccess.INIRead(IniFile, SettingName, "AutoEnhance2", False, False))
         ChkCurrentOnly.Checked = CBool(INIAccess.INIRead(IniFile, SettingName, "ShowCurrentThumbsOnly", True, False))
         FileNameCount = INIAccess.INIRead(IniFile, SettingName, "FileNameCount", 2000, True)
-        Dim lv As String = INIAccess.INIRead(IniFile, SettingName, "LEDARM", 0, True)
+        Dim ArmLevel As String = INIAccess.INIRead(IniFile, SettingName, "LEDARM", 0, True)
         ' The stored number is used as one gray level for R, G and B alike.
-        LEDarm.BackColor = Color.FromArgb(CInt(lv), CInt(lv), CInt(lv))
+        LEDarm.BackColor = Color.FromArgb(CInt(ArmLevel), CInt(ArmLevel), CInt(ArmLevel))
 
         ' Each light is set and then passed to its handler, in the order back, left top, left
         ' bottom, right, with a pause before each.

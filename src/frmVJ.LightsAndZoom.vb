@@ -334,11 +334,11 @@ Partial Public Class frmVJ
     ''' </summary>
     Private Sub lblStatus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblStatus.Click
         On Error Resume Next
-        Dim Temp As Long
+        Dim PortNumber As Long
 
-        Temp = VJPort2.FindVJ("")
-        If Temp > 0 Then
-            lblStatus.Text = "Found : COM" & Temp
+        PortNumber = VJPort2.FindVJ("")
+        If PortNumber > 0 Then
+            lblStatus.Text = "Found : COM" & PortNumber
 
             VJPort2.SendCommand("L" & Format(ScrollLT.value, "0000"))
             VJPort2.SendCommand("R" & Format(ScrollR.value, "0000"))
@@ -378,17 +378,17 @@ Partial Public Class frmVJ
     ''' </summary>
     Private Sub lblAutoBL_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblAutoBL.DoubleClick
         On Error Resume Next
-        Dim sTemp As String
-        sTemp = InputBox("New Value for Backlight for Transparency : BackLight Value", "AutoBL Value", Mid(lblAutoBL.Text, InStr(lblAutoBL.Text, ":") + 1))
-        If sTemp = "" Then Exit Sub
-        If Val(sTemp) = 0 Then Exit Sub
-        If Val(sTemp) > 250 Then sTemp = 255 & Mid(sTemp, InStr(sTemp & ",", ","))
-        Settings.BLAuto = Val(sTemp)
+        Dim NewValue As String
+        NewValue = InputBox("New Value for Backlight for Transparency : BackLight Value", "AutoBL Value", Mid(lblAutoBL.Text, InStr(lblAutoBL.Text, ":") + 1))
+        If NewValue = "" Then Exit Sub
+        If Val(NewValue) = 0 Then Exit Sub
+        If Val(NewValue) > 250 Then NewValue = 255 & Mid(NewValue, InStr(NewValue & ",", ","))
+        Settings.BLAuto = Val(NewValue)
         If Settings.BLAuto > 250 Then Settings.BLAuto = 255
         INIAccess.INIWrite(IniFile, "General", "BackLight", Settings.BLAuto)
         lblAutoBL.Text = "BL :" & Settings.BLAuto
-        If InStr(sTemp, ",") > 0 Then
-            Settings.BLAuto2 = Val(Split(sTemp, ",")(1))
+        If InStr(NewValue, ",") > 0 Then
+            Settings.BLAuto2 = Val(Split(NewValue, ",")(1))
             INIAccess.INIWrite(IniFile, "General", "BackLight2", Settings.BLAuto2)
             INIAccess.INIWrite(IniFile, "General", "BackLight", Settings.BLAuto)
             lblAutoBL.Text = "BL :" & Settings.BLAuto & " , " & Settings.BLAuto2
@@ -426,10 +426,10 @@ Partial Public Class frmVJ
         End If
 
         ' Create pen.
-        Dim blackPen As New Pen(Color.AntiqueWhite, 0.1)
+        Dim framePen As New Pen(Color.AntiqueWhite, 0.1)
         ' Draw rectangle to screen.
-        e.Graphics.DrawRectangle(blackPen, New Rectangle(0.4 * Display_Width, 0.4 * Display_Height, 0.2 * Display_Width, 0.2 * Display_Height))
-        blackPen.Dispose()
+        e.Graphics.DrawRectangle(framePen, New Rectangle(0.4 * Display_Width, 0.4 * Display_Height, 0.2 * Display_Width, 0.2 * Display_Height))
+        framePen.Dispose()
 
         If Not Live_Overlay Is Nothing Then
             ' The overlay is drawn last so it sits above the image and the centre box.

@@ -148,10 +148,10 @@ Partial Public Class frmVJ
 
         'Force Load Thumbs for Current Session Folders ----
 
-        If v = False Then
+        If ThumbsLoaded = False Then
 
             ' The flag is set first so thumbnails load only once.
-            v = True
+            ThumbsLoaded = True
 
             ThumbView1.Clear()
 
@@ -181,21 +181,21 @@ Partial Public Class frmVJ
 
         If RAWEnabled Then cmbResolution.Items.Add("RAW")
 
-        Dim sTemp As String = INIRead(IniFile, "ForceResolution", "ForceResolution", "NA", True)
+        Dim ForcedResolution As String = INIRead(IniFile, "ForceResolution", "ForceResolution", "NA", True)
 
 
         ' "NA" is the default, meaning the key is absent, so nothing is added.
-        If sTemp = "NA" Then
+        If ForcedResolution = "NA" Then
 
-        ElseIf sTemp.StartsWith("EHQ") Then
+        ElseIf ForcedResolution.StartsWith("EHQ") Then
 
-            cmbResolution.Items.Add((sTemp & ""))
-            cmbResolution.Text = (sTemp & "")
+            cmbResolution.Items.Add((ForcedResolution & ""))
+            cmbResolution.Text = (ForcedResolution & "")
 
         Else
 
-            cmbResolution.Items.Add("Force - " & sTemp)
-            cmbResolution.Text = ("Force - " & sTemp)
+            cmbResolution.Items.Add("Force - " & ForcedResolution)
+            cmbResolution.Text = ("Force - " & ForcedResolution)
 
         End If
 
@@ -204,22 +204,22 @@ Partial Public Class frmVJ
         ' for example ForceResolution3 over ForceResolution.
         For lngIter As Long = 1 To 5
 
-            sTemp = INIRead(IniFile, "ForceResolution", "ForceResolution" & lngIter.ToString, "NA", True)
+            ForcedResolution = INIRead(IniFile, "ForceResolution", "ForceResolution" & lngIter.ToString, "NA", True)
 
 
-            If sTemp = "NA" Then
+            If ForcedResolution = "NA" Then
 
-            ElseIf sTemp.StartsWith("EHQ") Then
+            ElseIf ForcedResolution.StartsWith("EHQ") Then
 
                 ' Numbered EHQ keys get an "EHQ - " prefix, while the unnumbered key above is
                 ' added as it stands.
-                cmbResolution.Items.Add("EHQ - " & sTemp)
-                cmbResolution.Text = ("EHQ - " & sTemp)
+                cmbResolution.Items.Add("EHQ - " & ForcedResolution)
+                cmbResolution.Text = ("EHQ - " & ForcedResolution)
 
             Else
 
-                cmbResolution.Items.Add("Force - " & sTemp)
-                cmbResolution.Text = ("Force - " & sTemp)
+                cmbResolution.Items.Add("Force - " & ForcedResolution)
+                cmbResolution.Text = ("Force - " & ForcedResolution)
 
             End If
 

@@ -16,17 +16,18 @@ Partial Public Class frmVJ
 
    Private Sub cmdCapture3D_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCapture3D.Click
       On Error Resume Next
-      Dim dl() As Object
+      Dim DeepLookParams() As Object
 
       If cmbMode.SelectedItem.ToString.StartsWith("DeepLook") Then
          If Session Is Nothing Then Exit Sub
          panelCapture.Enabled = False
          setKeepAlive(False)
          lblCameraStatus.Visible = True
-         ' The leading comma leaves dl(0) empty, so fields start at dl(1), and the trailing zeros
-         ' pad short input. For example, "3,5" gives dl(1)=3, dl(2)=5 and dl(3) to dl(5)=0.
-         dl = Split("," + txtDL.Text + ",0,0,0,0,0", ",")
-         CaptureDeep(dl(1), dl(2), dl(3), dl(4), dl(5))
+         ' The leading comma leaves DeepLookParams(0) empty, so fields start at index 1, and the
+         ' trailing zeros pad short input. For example, "3,5" gives 3 and 5 at indexes 1 and 2, and
+         ' 0 at indexes 3 to 5.
+         DeepLookParams = Split("," + txtDL.Text + ",0,0,0,0,0", ",")
+         CaptureDeep(DeepLookParams(1), DeepLookParams(2), DeepLookParams(3), DeepLookParams(4), DeepLookParams(5))
          SetStatus("")
          setKeepAlive(True)
          panelCapture.Enabled = True
@@ -73,15 +74,15 @@ Partial Public Class frmVJ
                panelCapture.Enabled = False
             End If
          ElseIf cmbMode.Text = "3DHighRes" Then
-            Dim res0 As Object
+            Dim Seconds As Object
 
-            res0 = 50
+            Seconds = 50
             tmrPreview.Interval = 1000
-            If Val(res0) = 0 Then Exit Sub
+            If Val(Seconds) = 0 Then Exit Sub
             ' Checking the box raises chkLockFocus_CheckedChanged, which sends set_aflock(1)
             ' before capture.
             If Not chkLockFocus.Checked Then chkLockFocus.Checked = True
-            Dim res As MsgBoxResult = MsgBox("Press Ok to Start Capture for " & res0 & " seconds", MsgBoxStyle.OkCancel)
+            Dim res As MsgBoxResult = MsgBox("Press Ok to Start Capture for " & Seconds & " seconds", MsgBoxStyle.OkCancel)
             If res = MsgBoxResult.Ok Then
                ' These commands are sent in this order, with a pause after each.
                VJPort2.SendCommand("m1000")
@@ -91,7 +92,7 @@ Partial Public Class frmVJ
                tmrPreview.Enabled = False
                ' Mode3D counts preview ticks. At 1000 ms per tick, 50 seconds gives 50*1000/1000+2
                ' = 52.
-               Mode3D = ((res0 * 1000) / tmrPreview.Interval) + 2
+               Mode3D = ((Seconds * 1000) / tmrPreview.Interval) + 2
                SetStatus("Capturing HiRes 3D Pls wait")
                Select Case Session.CamType
                   Case CHDKPTPRemote.cSession.Cams.Powershot_A430, CHDKPTPRemote.cSession.Cams.Powershot_A450, CHDKPTPRemote.cSession.Cams.Powershot_S100, CHDKPTPRemote.cSession.Cams.Powershot_S2_IS, CHDKPTPRemote.cSession.Cams.Powershot_S3_IS, CHDKPTPRemote.cSession.Cams.Powershot_S5_IS
@@ -103,15 +104,15 @@ Partial Public Class frmVJ
                panelCapture.Enabled = False
             End If
          ElseIf cmbMode.Text = "EDIA" Then
-            Dim res0 As Object
+            Dim Seconds As Object
 
-            res0 = 120
+            Seconds = 120
             tmrPreview.Interval = 1000
-            If Val(res0) = 0 Then Exit Sub
-            Dim res As MsgBoxResult = MsgBox("Press Ok to Start Capture for " & res0 & " seconds", MsgBoxStyle.OkCancel)
+            If Val(Seconds) = 0 Then Exit Sub
+            Dim res As MsgBoxResult = MsgBox("Press Ok to Start Capture for " & Seconds & " seconds", MsgBoxStyle.OkCancel)
             If res = MsgBoxResult.Ok Then
                tmrPreview.Enabled = False
-               Mode3D = ((res0 * 1000) / tmrPreview.Interval) + 2
+               Mode3D = ((Seconds * 1000) / tmrPreview.Interval) + 2
                SetStatus("Capturing EDIA Pls wait")
                Select Case Session.CamType
                   Case CHDKPTPRemote.cSession.Cams.Powershot_A430, CHDKPTPRemote.cSession.Cams.Powershot_A450, CHDKPTPRemote.cSession.Cams.Powershot_S100, CHDKPTPRemote.cSession.Cams.Powershot_S2_IS, CHDKPTPRemote.cSession.Cams.Powershot_S3_IS, CHDKPTPRemote.cSession.Cams.Powershot_S5_IS
@@ -236,16 +237,16 @@ Partial Public Class frmVJ
    Private Sub cmbResolution_DropDownClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbResolution.DropDownClosed
       On Error Resume Next
       If Session Is Nothing Then Exit Sub
-      Dim sInst As String = cmbResolution.SelectedItem
+      Dim ResolutionName As String = cmbResolution.SelectedItem
       ' Closing the list without a choice uses the first item.
-      If sInst = "" Then sInst = cmbResolution.Items(0).ToString
+      If ResolutionName = "" Then ResolutionName = cmbResolution.Items(0).ToString
       ' This camera serial always gets Max, whatever is selected.
       If Session.CamProp.Serial = "6E0F5CC5F09B4F8882612129A8B8C05E" Then
          Session.Resolution = CHDKPTPRemote.cSession.Resolutions.Max
       Else
          ' Select Case ignores case under Option Compare Text. Any unknown label falls back to
          ' Max.
-         Select Case sInst
+         Select Case ResolutionName
             Case "Max", ""
                Session.Resolution = CHDKPTPRemote.cSession.Resolutions.Max
             Case "Large(6MP)"
@@ -266,14 +267,14 @@ Partial Public Class frmVJ
 
    Private Sub cmdAddProfile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAddProfile.Click
       On Error Resume Next
-      Dim sInst As String
+      Dim ProfileName As String
       If cmbProfile.Text = "" Then MsgBox("You must Supply a profile name") : Exit Sub
-      sInst = cmbProfile.Text
+      ProfileName = cmbProfile.Text
       SaveSettings("Profile-" & cmbProfile.Text)
       ' Removing before adding keeps one entry per name and moves it to the end of the list.
       cmbProfile.Items.Remove(cmbProfile.Text)
-      cmbProfile.Items.Add(sInst)
-      cmbProfile.Text = sInst
+      cmbProfile.Items.Add(ProfileName)
+      cmbProfile.Text = ProfileName
    End Sub
 
    Private Sub tmrConnect_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrConnect.Tick
@@ -302,7 +303,7 @@ Partial Public Class frmVJ
       ThumbView1.Height = Me.Height - ChkCurrentOnly.Height - 60
    End Sub
 
-   Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butCamDown.Click
+   Private Sub butCamDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butCamDown.Click
       If Session Is Nothing Then Exit Sub
       Session.ExecuteScript("press 'down'", False)
    End Sub
@@ -488,7 +489,7 @@ Partial Public Class frmVJ
       Shell(cmd, AppWinStyle.Hide, True)
       SetStatus("Generating 3D file : " + fname)
       Dim Rotate3D As Boolean
-      Rotate3D = INIRead(INIAccess.iniFile, "General", "Rotate3D", False, True)
+      Rotate3D = INIRead(IniFile, "General", "Rotate3D", False, True)
       ' NoRotate overrides the INI setting Rotate3D.
       If Not NoRotate Then
          If Rotate3D Then
@@ -521,16 +522,16 @@ Partial Public Class frmVJ
       End If
    End Sub
 
-   Private Sub WaitALittle(ByVal Time130 As Int64, Optional ByVal Time120 As Int64 = -1)
+   Private Sub WaitALittle(ByVal Steps As Int64, Optional ByVal S100Steps As Int64 = -1)
       Dim t As Int64
-      t = Time130
+      t = Steps
       If Session Is Nothing Then
       ElseIf Session.CamType = CHDKPTPRemote.cSession.Cams.Powershot_A4300 Then
-         t = Time130 * 2
+         t = Steps * 2
       ElseIf Session.CamType = CHDKPTPRemote.cSession.Cams.Powershot_S100 Then
-         If Time120 <> -1 Then t = Time120
+         If S100Steps <> -1 Then t = S100Steps
       End If
-      ' For example, CommunicationDelay 100 with Time130 1 waits 100 ms, or 200 ms on an A4300.
+      ' For example, CommunicationDelay 100 with Steps 1 waits 100 ms, or 200 ms on an A4300.
       Threading.Thread.Sleep(CommunicationDelay * t)
 
    End Sub

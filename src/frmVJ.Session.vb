@@ -377,13 +377,13 @@ Partial Public Class frmVJ
 
         lblStatus_Click(Nothing, Nothing)
     End Sub
-    Private Sub setKeepAlive(Optional Disable As Int64 = 0)
+    Private Sub setKeepAlive(Optional Enable As Int64 = 0)
 
         Return
 
         On Error Resume Next
 
-        If Disable = 0 Then
+        If Enable = 0 Then
             tmrKeepAlive.Enabled = False
             Exit Sub
         End If
@@ -490,7 +490,7 @@ Partial Public Class frmVJ
     End Sub
 
 
-    Private Sub EwalWB_Click(sender As Object, e As EventArgs) Handles EwalWB.Click
+    Private Sub EvalWB_Click(sender As Object, e As EventArgs) Handles EvalWB.Click
         If Session Is Nothing Then Return
         Session.EvalWB()
     End Sub
@@ -498,7 +498,7 @@ Partial Public Class frmVJ
     Private Sub tmrPreview_Tick(sender As Object, e As EventArgs) Handles tmrPreview.Tick
         On Error Resume Next
         Static IsDownloading As Boolean = False
-        Static Argh As Int32
+        Static TickCounter As Int32
         Dim TrimStr As String
         If cmbTray.Text.ToUpper = "SRNO" Then
             TrimStr = Clipboard.GetText()
@@ -530,17 +530,17 @@ Partial Public Class frmVJ
         If Mode3D = -1 Then
             pvGetImage()
 
-            If Argh < 0 Then Argh = 1
-            cmdCapture3D.Text = 250 - Argh
-            Dim NmyBitmap As System.Drawing.Image
-            NmyBitmap = New Bitmap(Live_Image, Live_Image.Width, Live_Image.Width * 0.75)
+            If TickCounter < 0 Then TickCounter = 1
+            cmdCapture3D.Text = 250 - TickCounter
+            Dim FrameBitmap As System.Drawing.Image
+            FrameBitmap = New Bitmap(Live_Image, Live_Image.Width, Live_Image.Width * 0.75)
 
 
-            NmyBitmap.Save(Path3D + "\frame" & Argh & ".jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
-            NmyBitmap.Dispose()
+            FrameBitmap.Save(Path3D + "\frame" & TickCounter & ".jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+            FrameBitmap.Dispose()
 
-            Argh = Argh + 1
-            If Argh > 250 Then
+            TickCounter = TickCounter + 1
+            If TickCounter > 250 Then
 
                 tmrPreview.Interval = INIAccess.INIRead(IniFile, "General", "PreviewFreq", 200, True)
 
@@ -550,7 +550,7 @@ Partial Public Class frmVJ
                 Shell(Pat + "gen3d.exe " + Chr(34) + Path3D & "\frame" + Chr(34) + " 249 " + Chr(34) + RetNewFileName + Chr(34), AppWinStyle.MinimizedFocus, False)
                 panelCapture.Enabled = True
 
-                Argh = 0
+                TickCounter = 0
             End If
         ElseIf Mode3D > 0 Then
             Mode3D -= 1
@@ -595,11 +595,11 @@ Partial Public Class frmVJ
 
             picPreview.Refresh()
 
-            Argh = Argh - 1
-            If Argh < -250 Then
+            TickCounter = TickCounter - 1
+            If TickCounter < -250 Then
                 Session.ExecuteScript("press('display')", False)
 
-                Argh = -1
+                TickCounter = -1
             End If
 
 

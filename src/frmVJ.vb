@@ -11,7 +11,7 @@ Partial Public Class frmVJ
     ''' <summary>
     ''' Set once the destination folder's thumbnails have been loaded on start.
     ''' </summary>
-    Dim v As Boolean
+    Dim ThumbsLoaded As Boolean
     Dim Connected_Device As vjUSB.CHDKPTP.CHDKPTPDevice
     Dim Session As vjUSB.CHDKPTPRemote.cSessionMN
     Dim VJPort2 As VJAuto.ClsMegReg

@@ -247,13 +247,13 @@ Public Class frmscreen
             Case Keys.Tab
                 If e.Modifiers = Keys.Shift Then
                     PicMain.Visible = False
-                    Dim flng As Long
+                    Dim OldHeight As Long
 
                     ' Width and height swap so the turned picture keeps the area it filled, then
                     ' the box is centred again.
-                    flng = PicMain.Height
+                    OldHeight = PicMain.Height
                     PicMain.Height = PicMain.Width
-                    PicMain.Width = flng
+                    PicMain.Width = OldHeight
 
                     PicMain.Location = New Point((Width - PicMain.Width) / 2, (Height - PicMain.Height) / 2)
 
@@ -263,11 +263,11 @@ Public Class frmscreen
                     PicMain.Visible = True
                 Else
                     PicMain.Visible = False
-                    Dim flng As Long
+                    Dim OldHeight As Long
 
-                    flng = PicMain.Height
+                    OldHeight = PicMain.Height
                     PicMain.Height = PicMain.Width
-                    PicMain.Width = flng
+                    PicMain.Width = OldHeight
 
                     PicMain.Location = New Point((Width - PicMain.Width) / 2, (Height - PicMain.Height) / 2)
 
@@ -302,9 +302,9 @@ Public Class frmscreen
 
         ' A standard wheel notch reports 120, so each notch moves one picture. A positive delta,
         ' with the wheel turned away from the user, goes to the previous picture.
-        u = e.Delta / 120
+        WheelNotches = e.Delta / 120
         PicMain.Visible = False
-        i = frmVJ.ThumbView1.FocusedItem.Index - u
+        i = frmVJ.ThumbView1.FocusedItem.Index - WheelNotches
         ' Stepping past either end goes to the other end of the list, not by the leftover amount.
         If i > frmVJ.ThumbView1.Items.Count - 1 Then i = 0
         If i < 0 Then i = frmVJ.ThumbView1.Items.Count - 1
@@ -317,7 +317,7 @@ Public Class frmscreen
     ''' <summary>
     ''' The number of wheel notches in the last wheel event.
     ''' </summary>
-    Private u As Integer
+    Private WheelNotches As Integer
 
     Private Sub frmscreen_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         ' The form starts maximized, so this also sizes the box to the screen when it first opens.

@@ -189,8 +189,8 @@ Partial Public Class frmVJ
 
         ElseIf ForcedResolution.StartsWith("EHQ") Then
 
-            cmbResolution.Items.Add((ForcedResolution & ""))
-            cmbResolution.Text = (ForcedResolution & "")
+            cmbResolution.Items.Add(ForcedResolution)
+            cmbResolution.Text = ForcedResolution
 
         Else
 

@@ -176,8 +176,8 @@ Partial Public Class frmVJ
 							End If
 
 						End If
-						' Removes every .dl temp in the destination, including burst files.
-						Kill(txtDestination.Text & "*.dl")
+						' Removes vjtemp.dl and the burst files vjtemp.dl1, vjtemp.dl2 and so on from the destination.
+						Kill(DLFile & "*")
 					Case "MOV", "AVI", "MP4"
 						Select Case cmbMode.Text
 							Case "3DHighRes"

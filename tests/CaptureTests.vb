@@ -40,6 +40,7 @@ Public Class CaptureTests
         Assert.Equal(New Size(1200, 900), PicSize(Pics & "VJIMG0002.JPG"))
         Assert.False(File.Exists(Pics & "VJIMG0003.JPG"))
         Assert.Empty(Directory.GetFiles(Card, "*", SearchOption.AllDirectories))
+        Assert.Empty(Directory.GetFiles(Pics.TrimEnd("\"c), "vjtemp*"))
     End Sub
 
     <Fact>
